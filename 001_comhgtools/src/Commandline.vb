@@ -1,0 +1,51 @@
+''' <summary>
+''' Collects name=value arguments once, when the instance is created.
+''' </summary>
+Public Class Commandline
+
+    Private parameter As New Collection
+
+    Public Sub New()
+
+        Dim args As String
+
+        Dim i As Integer = 0
+
+        Dim pos As Integer
+
+        Dim key As String, wert As String
+
+        For Each args In System.Environment.GetCommandLineArgs()
+
+            pos = InStr(args, "=")
+
+            ' i > 0 skips the program path. The split is at the first "=", so "a=b=c" gives
+            ' key "a" and value "b=c". A repeated key makes Collection.Add throw.
+            If pos > 0 And i > 0 Then
+
+                key = Left(args, pos - 1)
+
+                wert = Right(args, Len(args) - pos)
+
+                parameter.Add(wert, key)
+
+            End If
+
+            i = i + 1
+
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' Returns "" for an unknown key. Collection keys are case-insensitive.
+    ''' </summary>
+    Public Function getValue(ByVal strKey As String) As String
+        Try
+            Return parameter(strKey).ToString()
+        Catch exc As Exception
+            Return ""
+        End Try
+    End Function
+
+End Class

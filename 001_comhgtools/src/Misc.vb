@@ -1,0 +1,67 @@
+Imports System.IO
+
+''' <summary>
+''' Miscellanious useful methods for General purposes
+''' </summary>
+''' <remarks></remarks>
+Public Class Misc
+
+    ''' <summary>
+    ''' Sets the value of an Objects specific Property
+    ''' </summary>
+    ''' <param name="objTarget">Object with the property</param>
+    ''' <param name="strProperty">The target property</param>
+    ''' <param name="objValue">New value</param>
+    ''' <remarks></remarks>
+    Public Shared Sub setPropertyValue(ByVal objTarget As Object, ByVal strProperty As String, ByVal objValue As Object)
+        'Gets the type of the Property
+        Dim objType As Type = objTarget.GetType()
+        'Sets the Value
+        objType.InvokeMember(strProperty, Reflection.BindingFlags.SetProperty, Nothing, objTarget, New Object() {objValue})
+    End Sub
+
+    ''' <summary>
+    ''' Gets the value of an Objects specific Property
+    ''' </summary>
+    ''' <param name="objTarget">Object with the property</param>
+    ''' <param name="strProperty">The target Property</param>
+    ''' <returns>Value of the property</returns>
+    ''' <remarks></remarks>
+    Public Shared Function getPropertyValue(ByVal objTarget As Object, ByVal strProperty As String) As Object
+        'Gets the type of the Property
+        Dim objType As Type = objTarget.GetType
+        Return objType.InvokeMember(strProperty, System.Reflection.BindingFlags.GetProperty, Nothing, objTarget, New Object() {})
+    End Function
+
+
+    ''' <summary>
+    ''' Retrieves the Encoding-Code of a File
+    ''' </summary>
+    ''' <param name="strFilename">Filename of the file</param>
+    ''' <returns>File encoding as System.Text.Encoding</returns>
+    ''' <remarks></remarks>
+    Public Shared Function getFileEncoding(ByVal strFilename As String) As System.Text.Encoding
+        Dim strEncoder As System.Text.Encoding = Nothing
+        Dim intPreamble(4) As Byte
+
+        Dim fs As New FileStream(strFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+        If fs.CanSeek Then
+            fs.Read(intPreamble, 0, 4)
+            If intPreamble(0) = &HEF And intPreamble(1) = &HBB And intPreamble(2) = &HBF Then
+                'UTF8
+                strEncoder = System.Text.Encoding.UTF8
+            ElseIf intPreamble(0) = &HFF And intPreamble(1) = &HFE Or intPreamble(0) = &HFE And intPreamble(1) = &HFF Or intPreamble(0) = &H0 And intPreamble(1) = &H0 And intPreamble(2) = &HFE And intPreamble(3) = &HFF Then
+                'Unicode
+                strEncoder = System.Text.Encoding.Unicode
+            Else
+                'ANSI
+                strEncoder = System.Text.Encoding.Default
+            End If
+        End If
+        fs.Close()
+
+        Return strEncoder
+
+    End Function
+
+End Class

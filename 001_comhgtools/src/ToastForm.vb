@@ -1,0 +1,63 @@
+Option Strict On
+Option Explicit On 
+
+Imports System.Threading
+Imports System.Windows.Forms.Form
+
+
+''' <summary>
+''' Eine Gemeinsame Basisklasse für Formulare, die wie Windows-Messages am unteren Bildschirmrand erscheinen und wieder verschwinden.
+''' </summary>
+''' <remarks></remarks>
+Public Class ToastForm
+
+    Public Sub New()
+        MyBase.New()
+
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Lässt das Fenster am unteren Bildschirmrand und damit am Rande der Sichtbarkeit erscheinen.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub fadeIn()
+        Dim _rect As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(Me)
+        Dim _startX As Integer = (_rect.Width - Me.Width)
+        ' Das Fenster rechts unten positionieren
+        Me.Top = _rect.Height
+        Me.Left = _startX
+        Me.Show()
+
+        ' Das Fenster langsam sichtbar werden lassen
+        For i As Integer = _rect.Height To (_rect.Height - Me.Height) Step -1
+            Me.Top = i
+            Me.Height = _rect.Height - i
+
+            Thread.Sleep(2)
+            Application.DoEvents()
+
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Lässt das Fenster am unteren Rand verschwinden.
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub fadeOut()
+        Dim _rect As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(Me)
+        Dim _startX As Integer = (_rect.Width - Me.Width)
+        Me.Top = _rect.Height
+        Me.Left = _startX
+
+        For i As Integer = _rect.Height - Me.Height To _rect.Height
+            Me.Top = i
+            Me.Height = _rect.Height - i
+            Thread.Sleep(2)
+            Application.DoEvents()
+        Next
+
+        Me.Hide()
+    End Sub
+
+End Class
