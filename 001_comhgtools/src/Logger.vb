@@ -405,7 +405,7 @@ Imports System.Collections.Specialized
     ' --- ZIP ---
     Private Function zip() As String
         ' Create the CRC instance
-        Dim crc As New ICSharpCode.SharpZipLib.Checksums.Crc32
+        Dim crc As New ICSharpCode.SharpZipLib.Checksum.Crc32
         ' Instantiate and open the logfile
         Dim strFilename As String
         ' Same name derivation as fileOpen, so the zipped file is the one currently being
