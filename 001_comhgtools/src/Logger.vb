@@ -100,7 +100,7 @@ Imports System.Collections.Specialized
         Set(ByVal Value As String)
             ' A bare file name is placed in the executing assembly's folder, e.g. "app.log"
             ' becomes "<assembly folder>\app.log".
-            If System.IO.Path.GetDirectoryName(Value) = "" Then
+            If Value <> "" AndAlso System.IO.Path.GetDirectoryName(Value) = "" Then
                 strLogFile = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) + "\" + Value
             Else
                 strLogFile = Value
