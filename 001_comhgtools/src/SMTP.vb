@@ -88,10 +88,14 @@ Public Class SMTP
             send(soc, "MAIL FROM:<" & email.From & ">")
             If receive(soc) <> 250 Then Throw New System.Exception("Server did not accept sender")
 
-            'Send the addressee to the server
-            For Each strRcpt As String In email.SendTo
-                send(soc, "RCPT TO:<" & strRcpt & ">")
-                If receive(soc) <> 250 Then Throw New System.Exception("Server did not accept recipient")
+            'Send the addressees, CC and BCC included, to the server
+            For Each colRcpt As StringCollection In New StringCollection() {email.SendTo, email.CC, email.BCC}
+                If Not colRcpt Is Nothing Then
+                    For Each strRcpt As String In colRcpt
+                        send(soc, "RCPT TO:<" & strRcpt & ">")
+                        If receive(soc) <> 250 Then Throw New System.Exception("Server did not accept recipient")
+                    Next
+                End If
             Next
 
             'Ready to send the data
@@ -161,8 +165,8 @@ Public Class SMTP
                     'Build the filename
                     Dim strFileName As String = CType(email.Attachments.Item(i), String)
                     Dim strFile As String
-                    If strFileName.LastIndexOf("\") <> -1 Then
-                        strFile = strFileName.Substring(strFileName.LastIndexOf("\") + 1, strFileName.Length - strFileName.LastIndexOf("\") - 1)
+                    If strFileName.LastIndexOf(Path.DirectorySeparatorChar) <> -1 Then
+                        strFile = strFileName.Substring(strFileName.LastIndexOf(Path.DirectorySeparatorChar) + 1, strFileName.Length - strFileName.LastIndexOf(Path.DirectorySeparatorChar) - 1)
                     Else
                         strFile = strFileName
                     End If
@@ -171,7 +175,8 @@ Public Class SMTP
                     send(soc, "Content-Transfer-Encoding: base64")
                     send(soc, "")
 
-                    send(soc, New String(toBase64(strFileName)))
+                    'Base64 lines of at most 76 characters (RFC 2045); SMTP refuses lines over 1000
+                    send(soc, System.Text.RegularExpressions.Regex.Replace(New String(toBase64(strFileName)), ".{76}(?=.)", "$0" & vbCrLf))
                     send(soc, "")
 
                     If i = email.Attachments.Count - 1 Then
