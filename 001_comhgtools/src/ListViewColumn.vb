@@ -12,6 +12,10 @@ Imports System.Windows.Forms
     Public width As Integer
     Public order As Integer
 
+    ' XmlSerializer needs a parameterless constructor.
+    Public Sub New()
+    End Sub
+
     Public Sub New(ByVal colHeader As String, ByVal colWidth As Integer, ByVal colOrder As Integer)
         Me.header = colHeader
         Me.width = colWidth
