@@ -35,7 +35,9 @@ Public Class AdvancedErrorProvider
 
         Next
 
-        For Each cntBase As Control In Form.Controls
+        ' Copies of the collections are checked: Mono's GetError adds an error icon control to
+        ' the parent of each control it is asked about.
+        For Each cntBase As Control In New ArrayList(Form.Controls)
             If checkContainer(cntBase) Then
                 Return True
             End If
@@ -64,7 +66,7 @@ Public Class AdvancedErrorProvider
     ''' </summary>
     Private Function checkContainer(ByVal cntBase As Control) As Boolean
         If cntBase.Controls.Count > 0 Then
-            For Each cntSub As Control In cntBase.Controls
+            For Each cntSub As Control In New ArrayList(cntBase.Controls)
                 If checkContainer(cntSub) Then
                     Return True
                 End If
