@@ -42,9 +42,9 @@ Public Class WinTail
             End If
             ' 2.0.6.0 start
             ' Split in Path und Filename
-            Dim intPos As Integer = strFilename.LastIndexOf("\")
-            ' LastIndexOf gives -1 when there is no backslash, so the path becomes empty and the
-            ' whole text stays the file name. The watcher needs directory and name apart.
+            Dim intPos As Integer = strFilename.LastIndexOf(Path.DirectorySeparatorChar)
+            ' LastIndexOf gives -1 when there is no directory separator, so the path becomes empty
+            ' and the whole text stays the file name. The watcher needs directory and name apart.
             strPath = strFilename.Substring(0, intPos + 1)
             strFilename = strFilename.Substring(intPos + 1)
             enc = com.hg.tools.Misc.getFileEncoding(strPath & strFilename)
