@@ -146,7 +146,8 @@ Public Class SMTP
                 send(soc, "Content-Type: text/plain; charset=" & Chr(34) & "iso-8859-1" & Chr(34))
                 send(soc, "Content-Transfer-Encoding: quoted-printable")
                 send(soc, "")
-                send(soc, toQuotedPrintable(email.Body))
+                'Soft line breaks after every 25 characters, encoded ones taking 3: lines of at most 76
+                send(soc, System.Text.RegularExpressions.Regex.Replace(toQuotedPrintable(email.Body), "(?:=[0-9A-F]{2}|[^=]){25}(?=.)", "$0=" & vbCrLf))
                 send(soc, "")
 
                 If MIMEDone Then

@@ -63,7 +63,7 @@ Public Class SmtpTests
         objMail.CC = collection("cc@example.com")
         objMail.BCC = collection("bcc@example.com")
         objMail.Subject = "Mail " & strDir
-        objMail.Body = "a=b äö"
+        objMail.Body = "a=b äö" & New String("x"c, 1000)
         objMail.Attachments = collection(strAttachment)
         Dim objSMTP As New SMTP("localhost")
         objSMTP.Logfile = New Logger(Logger.lvlLoglevel.lvlInformation, Logger.modeLogMode.modeFile, Path.Combine(strDir, "smtp.log"), "Hello", "SmtpTests", True)
@@ -73,7 +73,7 @@ Public Class SmtpTests
         Assert.Contains("X-RcptTo: to1@example.com, to2@example.com, cc@example.com, bcc@example.com", strMail)
         Assert.Contains("To: to1@example.com,to2@example.com", strMail)
         Assert.Contains("CC: cc@example.com", strMail)
-        Assert.Contains(vbLf & "a=3Db=20=E4=F6" & vbLf, strMail)
+        Assert.Contains(vbLf & "a=3Db=20=E4=F6" & New String("x"c, 19) & "=" & vbLf & New String("x"c, 25) & "=" & vbLf, strMail)
         Assert.Equal("AAEC+vv8", attachmentBase64(strMail, "data.bin"))
         Dim strLog As String = File.ReadAllText(Path.Combine(strDir, "smtp.log"))
         Assert.Contains("RCPT TO:<bcc@example.com>", strLog)
