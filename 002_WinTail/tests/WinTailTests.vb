@@ -23,6 +23,10 @@ Public Class WinTailTests
         clickButton(objForm, 1)
     End Sub
 
+    Private Shared Function enabledButtons(ByVal objWindow As WinTail.WinTail) As String
+        Return String.Join(" ", objWindow.ToolBar1.Buttons.Cast(Of ToolBarButton).Select(Function(b) b.Enabled))
+    End Function
+
     Private Sub assertShows(ByVal intFrom As Integer, ByVal intTo As Integer)
         Assert.Equal(intFrom.ToString("###,##0") & "-" & intTo.ToString("###,##0"), objForm.txtPositionVon.Text & "-" & objForm.txtPositionBis.Text)
         Assert.Equal(strText.Substring(intFrom, intTo - intFrom), objForm.txtContent.Text)
@@ -38,7 +42,7 @@ Public Class WinTailTests
         Assert.Equal(strSplash, objMain.Text)
         Assert.Equal(10, objMain.ImageList1.Images.Count)
         Assert.NotNull(objMain.Icon)
-        Assert.Equal("True True False True True False False False False False", String.Join(" ", objMain.ToolBar1.Buttons.Cast(Of ToolBarButton).Select(Function(b) b.Enabled)))
+        Assert.Equal("True True False True True False False False False False", enabledButtons(objMain))
         ' The first program argument fills the Filename box.
         Assert.Equal(Environment.GetCommandLineArgs()(1), objMain.txtFilename.Text)
         objMain.Close()
@@ -72,7 +76,7 @@ Public Class WinTailTests
         assertShows(5000 - 1024, 5000)
         Assert.StartsWith("Encoding: ", objForm.StatusBar1.Panels(1).Text)
         Assert.Equal("Watching " & strFile, objForm.StatusBar1.Panels(0).Text)
-        Assert.Equal("False False True True True True True True True True", String.Join(" ", objForm.ToolBar1.Buttons.Cast(Of ToolBarButton).Select(Function(b) b.Enabled)))
+        Assert.Equal("False False True True True True True True True True", enabledButtons(objForm))
     End Sub
 
     <Fact> Public Sub LiveTailAppendsAndKeepsTheLastKBytes()
@@ -95,7 +99,7 @@ Public Class WinTailTests
         clickButton(objForm, 2)
         Assert.False(objForm.watcher.EnableRaisingEvents)
         Assert.True(objForm.txtFilename.Enabled AndAlso objForm.txtBytes.Enabled)
-        Assert.Equal("True True False True True False False False False False", String.Join(" ", objForm.ToolBar1.Buttons.Cast(Of ToolBarButton).Select(Function(b) b.Enabled)))
+        Assert.Equal("True True False True True False False False False False", enabledButtons(objForm))
         Assert.Equal("Stopped tailing " & strFile, objForm.StatusBar1.Panels(0).Text)
     End Sub
 
