@@ -119,7 +119,7 @@ Public Class SMTP
                 For Each strRcpt As String In email.CC
                     strTempstring += strRcpt & ","
                 Next
-                strTempstring = strTempstring.Remove(strTempstring.Length - 1, 1)
+                If strTempstring <> "" Then strTempstring = strTempstring.Remove(strTempstring.Length - 1, 1)
 
                 If Not strTempstring = "" Then send(soc, "CC: " & strTempstring)
             End If
@@ -129,7 +129,7 @@ Public Class SMTP
                 For Each strRcpt As String In email.BCC
                     strTempstring += strRcpt & ","
                 Next
-                strTempstring = strTempstring.Remove(strTempstring.Length - 1, 1)
+                If strTempstring <> "" Then strTempstring = strTempstring.Remove(strTempstring.Length - 1, 1)
                 If Not strTempstring = "" Then send(soc, "BCC: " & strTempstring)
             End If
 
@@ -146,8 +146,9 @@ Public Class SMTP
                 send(soc, "Content-Type: text/plain; charset=" & Chr(34) & "iso-8859-1" & Chr(34))
                 send(soc, "Content-Transfer-Encoding: quoted-printable")
                 send(soc, "")
-                'Soft line breaks after every 25 characters, encoded ones taking 3: lines of at most 76
-                send(soc, System.Text.RegularExpressions.Regex.Replace(toQuotedPrintable(email.Body), "(?:=[0-9A-F]{2}|[^=]){25}(?=.)", "$0=" & vbCrLf))
+                'Soft line breaks after every 25 characters, encoded ones taking 3: lines of at most 76;
+                'a line-initial "." is doubled, as SMTP takes it away again (RFC 5321, 4.5.2)
+                send(soc, System.Text.RegularExpressions.Regex.Replace(System.Text.RegularExpressions.Regex.Replace(toQuotedPrintable(email.Body), "(?:=[0-9A-F]{2}|[^=]){25}(?=.)", "$0=" & vbCrLf), "(?m)^\.", ".."))
                 send(soc, "")
 
                 If MIMEDone Then

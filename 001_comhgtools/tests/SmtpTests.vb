@@ -80,6 +80,24 @@ Public Class SmtpTests
         Assert.Contains("221", strLog)
     End Sub
 
+    <Fact> Public Sub SendMailKeepsLineInitialDotsAndSkipsAnEmptyCC()
+        ' Wrapped after 25 characters, the body's "." starts a line; the second one's is a line of its own.
+        For Each strBody As String In {"The server restarted fine. Nothing else to report.", "The server restarted fine."}
+            Dim objMail As New Mail
+            objMail.From = "sender@example.com"
+            objMail.SendToString = "to@example.com"
+            objMail.CC = New StringCollection
+            objMail.Subject = "Dots " & Guid.NewGuid().ToString()
+            objMail.Body = strBody
+            Assert.True(New SMTP("localhost").sendMail(objMail))
+            Dim strMail As String = objServer.mailWith(objMail.Subject)
+            Assert.DoesNotContain("CC:", strMail)
+            Dim strPart As String = strMail.Substring(strMail.IndexOf("quoted-printable" & vbLf & vbLf) + 18)
+            strPart = strPart.Substring(0, strPart.IndexOf(vbLf & vbLf & "--s8ndicv63dfjsz3bndos")).Replace("=" & vbLf, "")
+            Assert.Equal(strBody, Text.RegularExpressions.Regex.Replace(strPart, "=[0-9A-F]{2}", Function(m) Chr(Convert.ToInt32(m.Value.Substring(1), 16))))
+        Next
+    End Sub
+
     <Fact> Public Sub SendMailIsFalseWhenRefusedOrUnreachable()
         Dim objMail As New Mail
         objMail.From = "sender@example.com"
