@@ -458,7 +458,6 @@ Imports System.Collections.Specialized
         Dim RegVar As RegistryKey = Registry.LocalMachine
         Dim dateLastAccess As Date
         Dim bolCheckLimit As Boolean = False
-        Dim thisFile As New System.IO.FileInfo(strLogFile)
 
 
         ' First check for the registry entry with the last access
@@ -490,7 +489,8 @@ Imports System.Collections.Specialized
                     bolCheckLimit = True
                 End If
             Else
-                ' we want to check if the file is bigger than the given size
+                ' we want to check if the file currently written (named as in fileOpen) is bigger than the given size
+                Dim thisFile As New System.IO.FileInfo(If(strFilename2 <> "", strFilename1 + Format(Now, strFilename2) + strFilename3, strFilename1))
                 If (thisFile.Length > intValue) Then
                     bolCheckLimit = True
                 End If

@@ -77,8 +77,10 @@ Public Class LoggerTests
     End Sub
 
     <Fact> Public Sub CheckLimitComparesWithLastAccess()
+        ' Without a log file there is nothing to check.
+        Assert.False(New Logger().checkLimit(Logger.rotateUnit.hours, 3))
         Dim strApp As String = "LoggerTests" & Guid.NewGuid().ToString("N")
-        Dim objLogger As New Logger(Logger.lvlLoglevel.lvlError, Logger.modeLogMode.modeFile, Path.Combine(strDir, "limit.log"), "Hello", strApp, True)
+        Dim objLogger As New Logger(Logger.lvlLoglevel.lvlError, Logger.modeLogMode.modeFile, Path.Combine(strDir, "limit_[yyyyMMdd].log"), "Hello", strApp, True)
         objLogger.log("0123456789", Logger.lvlLoglevel.lvlError)
         Try
             ' No LastAccess yet: it counts from tomorrow, so no limit is over.
@@ -92,7 +94,7 @@ Public Class LoggerTests
             Assert.False(objLogger.checkLimit(Logger.rotateUnit.days, 3))
             objKey.SetValue("LastAccess", DateAdd(DateInterval.Day, -3, Now))
             Assert.True(objLogger.checkLimit(Logger.rotateUnit.days, 2))
-            Dim lngLength As Long = New FileInfo(objLogger.Logfile).Length
+            Dim lngLength As Long = New FileInfo(Path.Combine(strDir, "limit_" & Format(Now, "yyyyMMdd") & ".log")).Length
             Assert.True(objLogger.checkLimit(Logger.rotateUnit.size, CInt(lngLength - 1)))
             Assert.False(objLogger.checkLimit(Logger.rotateUnit.size, CInt(lngLength)))
         Finally
