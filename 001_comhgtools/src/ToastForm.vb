@@ -23,11 +23,11 @@ Public Class ToastForm
     ''' <remarks></remarks>
     Public Sub fadeIn()
         Dim _rect As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(Me)
-        Dim _startX As Integer = (_rect.Width - Me.Width)
-        ' Das Fenster rechts unten positionieren
+        ' Das Fenster rechts unten positionieren, mit der Breite nach Show (Mono skaliert es beim ersten Show)
         Me.Top = _rect.Height
-        Me.Left = _startX
         Me.Show()
+        Dim _startX As Integer = (_rect.Width - Me.Width)
+        Me.Left = _startX
 
         ' Das Fenster langsam sichtbar werden lassen
         For i As Integer = _rect.Height To (_rect.Height - Me.Height) Step -1
@@ -46,6 +46,8 @@ Public Class ToastForm
     ''' <remarks></remarks>
     Public Sub fadeOut()
         Dim _rect As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(Me)
+        ' Die Höhe bleibt für ein weiteres fadeIn, das bis zu ihr wächst
+        Dim _height As Integer = Me.Height
         Dim _startX As Integer = (_rect.Width - Me.Width)
         Me.Top = _rect.Height
         Me.Left = _startX
@@ -58,6 +60,7 @@ Public Class ToastForm
         Next
 
         Me.Hide()
+        Me.Height = _height
     End Sub
 
 End Class

@@ -75,11 +75,18 @@ Public Class ToolsTests
         objToast.Infotext = "Saved"
         objToast.fadeIn()
         Assert.True(objToast.Visible)
-        Assert.Equal(Screen.GetWorkingArea(objToast).Height, objToast.Bottom)
+        ' Wholly on the screen, at its bottom right, at the size it is shown with.
+        Dim rctArea As Drawing.Rectangle = Screen.GetWorkingArea(objToast)
+        Dim rctBounds As Drawing.Rectangle = objToast.Bounds
+        Assert.True(rctArea.Contains(rctBounds), rctBounds.ToString())
+        Assert.Equal(New Drawing.Point(rctArea.Right, rctArea.Bottom), New Drawing.Point(rctBounds.Right, rctBounds.Bottom))
         Dim objLabel As Control = objToast.Controls(0)
         Assert.Equal("Saved", objLabel.Text)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objLabel, New Object() {EventArgs.Empty})
         Assert.False(objToast.Visible)
+        ' Hidden, not closed: a second fadeIn shows it whole again.
+        objToast.fadeIn()
+        Assert.Equal(rctBounds, objToast.Bounds)
         objToast.Dispose()
     End Sub
 End Class
