@@ -1,5 +1,5 @@
 ''' <summary>
-''' Finds text in formMain.txtContent, from the caret on. Shown modally as formFind.
+''' Finds text in formMain.txtContent, from the caret on, then from the start. Shown modally as formFind.
 ''' </summary>
 Public Class frmFind
     Inherits System.Windows.Forms.Form
@@ -14,6 +14,8 @@ Public Class frmFind
         Dim txtContent As TextBox = formMain.txtContent
         ' The search starts behind the selection, so the next click finds the next match.
         Dim intPos As Integer = InStr(txtContent.SelectionStart + txtContent.SelectionLength + 1, txtContent.Text, txtFind.Text, CompareMethod.Text)
+        ' Nothing behind the caret (Start and the navigation leave it at the end): once more from the start
+        If intPos = 0 Then intPos = InStr(txtContent.Text, txtFind.Text, CompareMethod.Text)
         If intPos > 0 Then
             txtContent.SelectionStart = intPos - 1
             txtContent.SelectionLength = txtFind.Text.Length

@@ -120,7 +120,6 @@ Public Class WinTailTests
                                  objFind.cmdFindNext.PerformClick()
                                  objFind.cmdClose.PerformClick()
                              End Sub)
-        objForm.txtContent.SelectionStart = 0
         clickButton(objForm, 4)
         Assert.Equal(intFirst & "+7 " & objForm.txtContent.Text.IndexOf("kkkkkkk", intFirst + 1), strSelections)
         Assert.Equal("No more ""not there"" found.", objMessage())
