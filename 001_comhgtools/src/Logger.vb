@@ -194,17 +194,22 @@ Imports System.Collections.Specialized
         Me.New(lvlLoglevel.lvlError, modeLogMode.modeEventlog, "", "Restart", "Contoso Application", True)
     End Sub
 
+    ' --- Name des aktuellen Logfiles ---
+    Private Function currentFilename() As String
+        If strFilename2 <> "" Then
+            ' The name is rebuilt on every call, so a dated pattern switches to a new file
+            ' when the formatted date changes.
+            Return strFilename1 + Format(Now, strFilename2) + strFilename3
+        Else
+            Return strFilename1
+        End If
+    End Function
+
     ' --- Logfile öffnen ---
     Private Sub fileOpen()
         Dim strAktFilename As String
         If strLogFile <> "" Then
-            If strFilename2 <> "" Then
-                ' The name is rebuilt on every open, so a dated pattern switches to a new file
-                ' when the formatted date changes.
-                strAktFilename = strFilename1 + Format(Now, strFilename2) + strFilename3
-            Else
-                strAktFilename = strFilename1
-            End If
+            strAktFilename = currentFilename()
 
             ' Append mode keeps existing content. FileShare.ReadWrite lets other processes
             ' open the file while a line is written.
@@ -407,14 +412,8 @@ Imports System.Collections.Specialized
         ' Create the CRC instance
         Dim crc As New ICSharpCode.SharpZipLib.Checksum.Crc32
         ' Instantiate and open the logfile
-        Dim strFilename As String
-        ' Same name derivation as fileOpen, so the zipped file is the one currently being
-        ' written.
-        If strFilename2 <> "" Then
-            strFilename = strFilename1 + Format(Now, strFilename2) + strFilename3
-        Else
-            strFilename = strFilename1
-        End If
+        ' The name fileOpen uses, so the zipped file is the one currently being written.
+        Dim strFilename As String = currentFilename()
 
         ' Generate the zipfile name
         Dim strZipfile As String = strFilename.Substring(0, strFilename.LastIndexOf(".")) + ".zip"
@@ -489,8 +488,8 @@ Imports System.Collections.Specialized
                     bolCheckLimit = True
                 End If
             Else
-                ' we want to check if the file currently written (named as in fileOpen) is bigger than the given size
-                Dim thisFile As New System.IO.FileInfo(If(strFilename2 <> "", strFilename1 + Format(Now, strFilename2) + strFilename3, strFilename1))
+                ' we want to check if the file currently written is bigger than the given size
+                Dim thisFile As New System.IO.FileInfo(currentFilename())
                 If (thisFile.Length > intValue) Then
                     bolCheckLimit = True
                 End If
