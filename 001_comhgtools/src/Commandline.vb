@@ -20,13 +20,14 @@ Public Class Commandline
             pos = InStr(args, "=")
 
             ' i > 0 skips the program path. The split is at the first "=", so "a=b=c" gives
-            ' key "a" and value "b=c". A repeated key makes Collection.Add throw.
+            ' key "a" and value "b=c". A repeated key, in any letter case, takes the last value.
             If pos > 0 And i > 0 Then
 
                 key = Left(args, pos - 1)
 
                 wert = Right(args, Len(args) - pos)
 
+                If parameter.Contains(key) Then parameter.Remove(key)
                 parameter.Add(wert, key)
 
             End If

@@ -239,9 +239,8 @@ Imports System.Collections.Specialized
             ' first write. Files opened after a date change get no header.
             If bolFileNew Then
                 output.WriteLine("############################")
-                ' Level here is the parameter of this message, which shadows the Level
-                ' property.
-                output.WriteLine("Logging Level: " + strLevelText(Level))
+                ' The configured level, not the level of this message.
+                output.WriteLine("Logging Level: " + strLevelText(mLogLevel))
 
                 If strArrCategoriesAllowed Is Nothing Then
                     strCat = "<all>"
@@ -283,6 +282,7 @@ Imports System.Collections.Specialized
                 If mLogMode = modeLogMode.modeBoth Or mLogMode = modeLogMode.modeEventlog Then
                     ' The EventLog is recreated with strApplication as its source, so a
                     ' changed Application takes effect on the next message.
+                    eventlog.Dispose()
                     eventlog = New EventLog("Application", ".", strApplication)
                     ' lvlNothing has no case here, so such a message skips the event log but
                     ' is still written to the file.
@@ -316,6 +316,7 @@ Imports System.Collections.Specialized
         ' the active mode.
         Try
             If mLogMode = modeLogMode.modeBoth Or mLogMode = modeLogMode.modeEventlog Then
+                eventlog.Dispose()
                 eventlog = New EventLog("Application", ".", strApplication)
                 eventlog.WriteEntry(convertExceptionToString(exc, 0), EventLogEntryType.Error)
             End If
@@ -416,13 +417,14 @@ Imports System.Collections.Specialized
         Dim strFilename As String = currentFilename()
 
         ' Generate the zipfile name
-        Dim strZipfile As String = strFilename.Substring(0, strFilename.LastIndexOf(".")) + ".zip"
+        Dim strZipfile As String = System.IO.Path.ChangeExtension(strFilename, ".zip")
 
+        ' Open the logfile first, so that a missing one leaves no open zipfile behind
+        Dim fs As System.IO.FileStream = System.IO.File.OpenRead(strFilename)
         ' Create the ZipOutputStream
         Dim s As New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(System.IO.File.Create(strZipfile))
 
         s.SetLevel(9) ' 0-9, 9 being the highest level of compression
-        Dim fs As System.IO.FileStream = System.IO.File.OpenRead(strFilename)
         ' The whole file is read into memory, and CInt limits it to sizes that fit in an
         ' Integer.
         Dim intFilesize As Integer = CInt(fs.Length)
@@ -495,9 +497,13 @@ Imports System.Collections.Specialized
                 End If
             End If
 
-            ' Update LastAccess
-            dateLastAccess = Now()
-            keyRead.SetValue("LastAccess", dateLastAccess)
+            ' Update LastAccess when the limit is reached, or when there is none yet, so the
+            ' span counts from the latest Logfile-Generation
+            If bolCheckLimit Or keyRead.GetValue("LastAccess") Is Nothing Then
+                dateLastAccess = Now()
+                keyRead.SetValue("LastAccess", dateLastAccess)
+            End If
+            keyRead.Close()
             RegVar.Close()
         End If
 

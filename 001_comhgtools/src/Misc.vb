@@ -50,9 +50,18 @@ Public Class Misc
             If intPreamble(0) = &HEF And intPreamble(1) = &HBB And intPreamble(2) = &HBF Then
                 'UTF8
                 strEncoder = System.Text.Encoding.UTF8
-            ElseIf intPreamble(0) = &HFF And intPreamble(1) = &HFE Or intPreamble(0) = &HFE And intPreamble(1) = &HFF Or intPreamble(0) = &H0 And intPreamble(1) = &H0 And intPreamble(2) = &HFE And intPreamble(3) = &HFF Then
+            ElseIf intPreamble(0) = &HFF And intPreamble(1) = &HFE And intPreamble(2) = &H0 And intPreamble(3) = &H0 Then
+                'UTF32
+                strEncoder = System.Text.Encoding.UTF32
+            ElseIf intPreamble(0) = &HFF And intPreamble(1) = &HFE Then
                 'Unicode
                 strEncoder = System.Text.Encoding.Unicode
+            ElseIf intPreamble(0) = &HFE And intPreamble(1) = &HFF Then
+                'Unicode big endian
+                strEncoder = System.Text.Encoding.BigEndianUnicode
+            ElseIf intPreamble(0) = &H0 And intPreamble(1) = &H0 And intPreamble(2) = &HFE And intPreamble(3) = &HFF Then
+                'UTF32 big endian
+                strEncoder = New System.Text.UTF32Encoding(True, True)
             Else
                 'ANSI
                 strEncoder = System.Text.Encoding.Default

@@ -68,12 +68,13 @@ Public Class SMTP
 
         'Boolean Flag, set when the last MIME part has been sent
         Dim MIMEDone As Boolean = False
+        Dim soc As Socket = Nothing
 
         Try
 
             'Initiate the Socket Connection to the Server at Port 25
             Dim qEndPoint As New IPEndPoint(Dns.Resolve(strServer).AddressList(0), 25)
-            Dim soc As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+            soc = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
             soc.Connect(qEndPoint)
 
             If Not soc.Connected Then Throw New System.Exception("Could not create connection")
@@ -124,14 +125,7 @@ Public Class SMTP
                 If Not strTempstring = "" Then send(soc, "CC: " & strTempstring)
             End If
 
-            If Not email.BCC Is Nothing Then
-                strTempstring = ""
-                For Each strRcpt As String In email.BCC
-                    strTempstring += strRcpt & ","
-                Next
-                If strTempstring <> "" Then strTempstring = strTempstring.Remove(strTempstring.Length - 1, 1)
-                If Not strTempstring = "" Then send(soc, "BCC: " & strTempstring)
-            End If
+            'BCC addresses are hidden: they get their RCPT TO above, and no header
 
             send(soc, "Subject: " & email.Subject)
 
@@ -204,6 +198,7 @@ Public Class SMTP
 
         Catch ex As Exception
             If Not objLogger Is Nothing Then objLogger.log(ex)
+            If Not soc Is Nothing Then soc.Close()
             sendMail = False
 
         End Try
@@ -223,7 +218,8 @@ Public Class SMTP
 
         Catch ex As System.Exception
             If Not objLogger Is Nothing Then objLogger.log(ex)
-            Return Nothing
+            'An attachment that can't be read fails the whole mail
+            Throw
         End Try
 
         'Speicherbedarf der Base64 Daten berechnen (3 Byte = 4 Bytes)

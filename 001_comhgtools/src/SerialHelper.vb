@@ -21,27 +21,30 @@ Public Class SerialHelper
         Dim fs As New FileStream(datei, FileMode.Create, FileAccess.Write, FileShare.None)
         Dim bf As Object
 
-        'je nach serialisierungstyp einen anderen serialisierer erstellen
-        Select Case Typ
-            Case SerialTyp.BINARY
-                bf = New BinaryFormatter
-            Case SerialTyp.SOAP
-                bf = New SoapFormatter
-            Case SerialTyp.XML
-                bf = New XmlSerializer(obj.GetType)
-            Case Else
-                Throw New Exception("Serializer not supported")
-        End Select
+        Try
+            'je nach serialisierungstyp einen anderen serialisierer erstellen
+            Select Case Typ
+                Case SerialTyp.BINARY
+                    bf = New BinaryFormatter
+                Case SerialTyp.SOAP
+                    bf = New SoapFormatter
+                Case SerialTyp.XML
+                    bf = New XmlSerializer(obj.GetType)
+                Case Else
+                    Throw New Exception("Serializer not supported")
+            End Select
 
-        ' Die eigentliche Serialisierung
-        ' Ahh!!! *QUICK-AND-DIRTY* :^) 
-        ' Dieses Verfahren ist sehr ineffizient, so klappt 
-        ' es nur, wenn sich die Methode "Serialize" immer noch 
-        ' am selben Platze befindet... 
-        Dim mi As System.Reflection.MethodInfo = bf.GetType.GetMethod("Serialize", New Type() {GetType(System.IO.Stream), GetType(Object)})
-        mi.Invoke(bf, New Object() {fs, obj})
+            ' Die eigentliche Serialisierung
+            ' Ahh!!! *QUICK-AND-DIRTY* :^) 
+            ' Dieses Verfahren ist sehr ineffizient, so klappt 
+            ' es nur, wenn sich die Methode "Serialize" immer noch 
+            ' am selben Platze befindet... 
+            Dim mi As System.Reflection.MethodInfo = bf.GetType.GetMethod("Serialize", New Type() {GetType(System.IO.Stream), GetType(Object)})
+            mi.Invoke(bf, New Object() {fs, obj})
 
-        fs.Close()
+        Finally
+            fs.Close()
+        End Try
 
     End Sub
 
@@ -60,31 +63,34 @@ Public Class SerialHelper
         'Eine Datei-Connection zum Lesen öffnen
         Dim fs As New FileStream(Datei, FileMode.Open)
 
-        'Einen passenden Deserializer wählen
-        Select Case typ
-            Case SerialTyp.BINARY
-                bf = New BinaryFormatter
-            Case SerialTyp.SOAP
-                bf = New SoapFormatter
-            Case SerialTyp.XML
-                If Objekttyp Is Nothing Then
-                    MsgBox("Fehler: Für den XML-Deserialisierer muss der zu deserialisierende Objekttyp bekannt sein!")
-                End If
-                bf = New XmlSerializer(Objekttyp)
-            Case Else
-                Throw New Exception("Deserializer not supported")
-        End Select
+        Try
+            'Einen passenden Deserializer wählen
+            Select Case typ
+                Case SerialTyp.BINARY
+                    bf = New BinaryFormatter
+                Case SerialTyp.SOAP
+                    bf = New SoapFormatter
+                Case SerialTyp.XML
+                    If Objekttyp Is Nothing Then
+                        MsgBox("Fehler: Für den XML-Deserialisierer muss der zu deserialisierende Objekttyp bekannt sein!")
+                    End If
+                    bf = New XmlSerializer(Objekttyp)
+                Case Else
+                    Throw New Exception("Deserializer not supported")
+            End Select
 
-        ' Die eigentliche Deserialisierung
-        ' Ahh!!! *QUICK-AND-DIRTY* :^) 
-        ' Dieses Verfahren ist sehr ineffizient, so klappt 
-        ' es nur, wenn sich die Methode "Deserialize" immer noch 
-        ' am selben Platze befindet... 
-        Dim mi As System.Reflection.MethodInfo = bf.GetType.GetMethod("Deserialize", New Type() {GetType(System.IO.Stream)})
-        deserializedObj = mi.Invoke(bf, New Object() {fs})
+            ' Die eigentliche Deserialisierung
+            ' Ahh!!! *QUICK-AND-DIRTY* :^) 
+            ' Dieses Verfahren ist sehr ineffizient, so klappt 
+            ' es nur, wenn sich die Methode "Deserialize" immer noch 
+            ' am selben Platze befindet... 
+            Dim mi As System.Reflection.MethodInfo = bf.GetType.GetMethod("Deserialize", New Type() {GetType(System.IO.Stream)})
+            deserializedObj = mi.Invoke(bf, New Object() {fs})
 
-        ' Alles klar! 
-        fs.Close()
+            ' Alles klar! 
+        Finally
+            fs.Close()
+        End Try
         Return deserializedObj
 
     End Function

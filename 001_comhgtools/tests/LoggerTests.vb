@@ -85,14 +85,14 @@ Public Class LoggerTests
         Try
             ' No LastAccess yet: it counts from tomorrow, so no limit is over.
             Assert.False(objLogger.checkLimit(Logger.rotateUnit.hours, 0))
-            Dim objKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\H&G\" & strApp, True)
-            objKey.SetValue("LastAccess", DateAdd(DateInterval.Hour, -5, Now))
+            ' checkLimit closes the key, and Mono then refuses other handles on it: one each time.
+            Dim setLastAccess As Action(Of Date) = Sub(datValue) Registry.LocalMachine.OpenSubKey("Software\H&G\" & strApp, True).SetValue("LastAccess", datValue)
+            setLastAccess(DateAdd(DateInterval.Hour, -5, Now))
             Assert.True(objLogger.checkLimit(Logger.rotateUnit.hours, 4))
-            ' checkLimit has set LastAccess to now.
+            ' The limit was reached, so LastAccess counts from now; one not reached leaves it.
             Assert.False(objLogger.checkLimit(Logger.rotateUnit.hours, 4))
-            objKey.SetValue("LastAccess", DateAdd(DateInterval.Day, -3, Now))
+            setLastAccess(DateAdd(DateInterval.Day, -3, Now))
             Assert.False(objLogger.checkLimit(Logger.rotateUnit.days, 3))
-            objKey.SetValue("LastAccess", DateAdd(DateInterval.Day, -3, Now))
             Assert.True(objLogger.checkLimit(Logger.rotateUnit.days, 2))
             Dim lngLength As Long = New FileInfo(Path.Combine(strDir, "limit_" & Format(Now, "yyyyMMdd") & ".log")).Length
             Assert.True(objLogger.checkLimit(Logger.rotateUnit.size, CInt(lngLength - 1)))

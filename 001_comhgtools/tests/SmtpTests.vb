@@ -73,6 +73,7 @@ Public Class SmtpTests
         Assert.Contains("X-RcptTo: to1@example.com, to2@example.com, cc@example.com, bcc@example.com", strMail)
         Assert.Contains("To: to1@example.com,to2@example.com", strMail)
         Assert.Contains("CC: cc@example.com", strMail)
+        Assert.DoesNotContain("BCC:", strMail)
         Assert.Contains(vbLf & "a=3Db=20=E4=F6" & New String("x"c, 19) & "=" & vbLf & New String("x"c, 25) & "=" & vbLf, strMail)
         Assert.Equal("AAEC+vv8", attachmentBase64(strMail, "data.bin"))
         Dim strLog As String = File.ReadAllText(Path.Combine(strDir, "smtp.log"))
@@ -105,6 +106,8 @@ Public Class SmtpTests
         objMail.Subject = "Refused " & strDir
         Assert.False(New SMTP("localhost").sendMail(objMail))
         objMail.SendToString = "to@example.com"
+        objMail.Attachments = collection(Path.Combine(strDir, "missing.bin"))
+        Assert.False(New SMTP("localhost").sendMail(objMail))
         Assert.False(New SMTP("nohost.invalid").sendMail(objMail))
         Assert.False(Directory.GetFiles(Path.Combine(objServer.strMaildir, "new")).Any(Function(f) File.ReadAllText(f).Contains(objMail.Subject)))
     End Sub

@@ -22,8 +22,10 @@ Public Class ToolsTests
         Dim strFile As String = Path.Combine(strDir, "enc.txt")
         File.WriteAllText(strFile, "x", New Text.UTF8Encoding(True))
         Assert.Equal(Text.Encoding.UTF8, Misc.getFileEncoding(strFile))
-        File.WriteAllText(strFile, "x", New Text.UnicodeEncoding(True, True))
-        Assert.Equal(Text.Encoding.Unicode, Misc.getFileEncoding(strFile))
+        For Each objEncoding As Text.Encoding In {Text.Encoding.Unicode, Text.Encoding.BigEndianUnicode, Text.Encoding.UTF32, New Text.UTF32Encoding(True, True)}
+            File.WriteAllText(strFile, "x", objEncoding)
+            Assert.Equal(objEncoding, Misc.getFileEncoding(strFile))
+        Next
         File.WriteAllText(strFile, "plain", New Text.UTF8Encoding(False))
         Assert.Equal(Text.Encoding.Default, Misc.getFileEncoding(strFile))
     End Sub
