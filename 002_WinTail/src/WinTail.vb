@@ -41,10 +41,11 @@ Public Class WinTail
                 Exit Sub
             End If
             ' 2.0.6.0 start
+            ' A relative name is taken from the current directory, so the path is never empty
+            strFilename = Path.GetFullPath(strFilename)
             ' Split in Path und Filename
             Dim intPos As Integer = strFilename.LastIndexOf(Path.DirectorySeparatorChar)
-            ' LastIndexOf gives -1 when there is no directory separator, so the path becomes empty
-            ' and the whole text stays the file name. The watcher needs directory and name apart.
+            ' The watcher needs directory and name apart.
             strPath = strFilename.Substring(0, intPos + 1)
             strFilename = strFilename.Substring(intPos + 1)
             enc = com.hg.tools.Misc.getFileEncoding(strPath & strFilename)
@@ -54,8 +55,9 @@ Public Class WinTail
             ' keep appending while it is open here.
             StatusBar1.Panels(1).Text = "Encoding: " & input.CurrentEncoding.EncodingName
             ' kBytes to show times 1024, e.g. 10 gives 10240; this one value also caps the text
-            ' kept on screen and sets the page step when navigating.
-            intShow = CInt(txtBytes.Text) * 1024
+            ' kept on screen and sets the page step when navigating. Val reads the number as
+            ' checkStartButton does, so "10 kB" gives 10 too.
+            intShow = CInt(Val(txtBytes.Text)) * 1024
             intLastPosition = CInt(input.BaseStream.Length)
             If intShow > input.BaseStream.Length Then
                 input.BaseStream.Position = 0
@@ -91,7 +93,7 @@ Public Class WinTail
 
             Call showStatus("Watching " & strPath & strFilename)
             updateTime()
-        Catch ex As FileNotFoundException
+        Catch ex As Exception When TypeOf ex Is IOException Or TypeOf ex Is UnauthorizedAccessException
             MsgBox("Could not open file.", MsgBoxStyle.Exclamation, "Error")
         End Try
     End Sub
@@ -287,6 +289,7 @@ Public Class WinTail
         If oGoto.ShowDialog() = DialogResult.OK Then
             readByPosition(oGoto.intPosition)
         End If
+        oGoto.Dispose()
     End Sub
     Private Sub gotoBegin()
         readByPosition(0)
@@ -346,7 +349,7 @@ Public Class WinTail
     End Function
     Private Sub readByPosition(ByVal intFrom As Integer)
         ' VB arrays take the upper bound, so this holds intShow + 1 chars; ReadBlock fills at most
-        ' intShow.
+        ' intShow, and only the intRead chars read are shown.
         Dim content(intShow) As Char
         Dim intTo As Integer
         Dim intRead As Integer
@@ -366,7 +369,7 @@ Public Class WinTail
         intRead = input.ReadBlock(content, 0, intShow)
         intTo = intFrom + intRead
 
-        Dim strContent As String = CType(content, String)
+        Dim strContent As String = New String(content, 0, intRead)
         txtContent.Text = ""
         txtContent.AppendText(strContent)
         txtPositionVon.Text = intFrom.ToString("###,##0")

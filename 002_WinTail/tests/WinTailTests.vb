@@ -69,9 +69,13 @@ Public Class WinTailTests
         Dim objMessage As Func(Of String) = nextMessage()
         raise(objForm.txtFilename, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
         Assert.Equal("Please select a file for tailing", objMessage())
+        objForm.txtFilename.Text = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "x.log")
+        objMessage = nextMessage()
+        raise(objForm.txtFilename, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal("Could not open file.", objMessage())
 
         objForm.txtFilename.Text = strFile
-        objForm.txtBytes.Text = "1"
+        objForm.txtBytes.Text = "1 kB"
         raise(objForm.txtFilename, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
         assertShows(5000 - 1024, 5000)
         Assert.StartsWith("Encoding: ", objForm.StatusBar1.Panels(1).Text)
@@ -80,7 +84,11 @@ Public Class WinTailTests
     End Sub
 
     <Fact> Public Sub LiveTailAppendsAndKeepsTheLastKBytes()
-        startTailing()
+        ' A name relative to the current directory, as on the command line.
+        Environment.CurrentDirectory = Path.GetTempPath()
+        objForm.txtFilename.Text = Path.GetFileName(strFile)
+        objForm.txtBytes.Text = "1"
+        clickButton(objForm, 1)
         Dim strUpdate As String = objForm.StatusBar1.Panels(2).Text
         Threading.Thread.Sleep(1100)
         Dim strLine As String = vbLf & New String("z"c, 700) & " appended"
