@@ -17,8 +17,8 @@ Public Class WinTailTests
     End Sub
 
     ' Start with kBytes 1, so a page is 1024 bytes.
-    Private Sub startTailing()
-        objForm.txtFilename.Text = strFile
+    Private Sub startTailing(Optional ByVal strName As String = Nothing)
+        objForm.txtFilename.Text = If(strName, strFile)
         objForm.txtBytes.Text = "1"
         clickButton(objForm, 1)
     End Sub
@@ -86,9 +86,7 @@ Public Class WinTailTests
     <Fact> Public Sub LiveTailAppendsAndKeepsTheLastKBytes()
         ' A name relative to the current directory, as on the command line.
         Environment.CurrentDirectory = Path.GetTempPath()
-        objForm.txtFilename.Text = Path.GetFileName(strFile)
-        objForm.txtBytes.Text = "1"
-        clickButton(objForm, 1)
+        startTailing(Path.GetFileName(strFile))
         Dim strUpdate As String = objForm.StatusBar1.Panels(2).Text
         Threading.Thread.Sleep(1100)
         Dim strLine As String = vbLf & New String("z"c, 700) & " appended"
