@@ -159,7 +159,7 @@ Public Class SMTP
                 For i As Integer = 0 To email.Attachments.Count - 1
 
                     'Build the filename
-                    Dim strFileName As String = CType(email.Attachments.Item(i), String)
+                    Dim strFileName As String = email.Attachments.Item(i)
                     Dim strFile As String
                     If strFileName.LastIndexOf(Path.DirectorySeparatorChar) <> -1 Then
                         strFile = strFileName.Substring(strFileName.LastIndexOf(Path.DirectorySeparatorChar) + 1, strFileName.Length - strFileName.LastIndexOf(Path.DirectorySeparatorChar) - 1)
@@ -206,15 +206,15 @@ Public Class SMTP
     End Function
 
     Private Function toBase64(ByVal strFilename As String) As Char()
-        Dim subTime As Integer
+        Dim intBase64Length As Integer
         Dim Binary() As Byte, Base64() As Char
 
         Try
             'Datei laden
-            Dim bundesliste As New System.IO.FileStream(strFilename, FileMode.Open, FileAccess.Read)
-            ReDim Binary(CInt(bundesliste.Length) - 1)
-            Dim datensatz As Long = bundesliste.Read(Binary, 0, CInt(bundesliste.Length))
-            bundesliste.Close()
+            Dim fs As New System.IO.FileStream(strFilename, FileMode.Open, FileAccess.Read)
+            ReDim Binary(CInt(fs.Length) - 1)
+            fs.Read(Binary, 0, CInt(fs.Length))
+            fs.Close()
 
         Catch ex As System.Exception
             If Not objLogger Is Nothing Then objLogger.log(ex)
@@ -223,12 +223,12 @@ Public Class SMTP
         End Try
 
         'Speicherbedarf der Base64 Daten berechnen (3 Byte = 4 Bytes)
-        subTime = CInt((4 / 3) * Binary.Length)
+        intBase64Length = CInt((4 / 3) * Binary.Length)
         'und ggf. auf 4 aufrunden
-        If subTime Mod 4 <> 0 Then subTime += 4 - subTime Mod 4
+        If intBase64Length Mod 4 <> 0 Then intBase64Length += 4 - intBase64Length Mod 4
 
         'Speicher des Base64 Arrays festlegen
-        ReDim Base64(subTime - 1)
+        ReDim Base64(intBase64Length - 1)
 
         'Konvertieren, bei Fehlern eine Fehlerbehandlung durchführen
         Try
