@@ -7,7 +7,7 @@ Public Class Commandline
 
     Public Sub New()
 
-        Dim args As String
+        Dim arg As String
 
         Dim i As Integer = 0
 
@@ -15,17 +15,17 @@ Public Class Commandline
 
         Dim key As String, wert As String
 
-        For Each args In System.Environment.GetCommandLineArgs()
+        For Each arg In System.Environment.GetCommandLineArgs()
 
-            pos = InStr(args, "=")
+            pos = InStr(arg, "=")
 
             ' i > 0 skips the program path. The split is at the first "=", so "a=b=c" gives
             ' key "a" and value "b=c". A repeated key, in any letter case, takes the last value.
             If pos > 0 And i > 0 Then
 
-                key = Left(args, pos - 1)
+                key = Left(arg, pos - 1)
 
-                wert = Right(args, Len(args) - pos)
+                wert = Right(arg, Len(arg) - pos)
 
                 If parameter.Contains(key) Then parameter.Remove(key)
                 parameter.Add(wert, key)

@@ -10,17 +10,17 @@ Public Class LoggerCategories
     Shared Sub InitCategoriesFromAssemblies()
         'Lets check the Entry Assembly
         ListCategories.Clear()
-        Dim assemblytest As Assembly = Assembly.GetEntryAssembly
+        Dim entryAssembly As Assembly = Assembly.GetEntryAssembly
         'For each referenced assembly
-        For Each Assemblies As AssemblyName In assemblytest.GetReferencedAssemblies()
+        For Each referencedName As AssemblyName In entryAssembly.GetReferencedAssemblies()
             'Load that referenced assembly
-            Dim test As Assembly = Assembly.Load(Assemblies.FullName)
+            Dim referencedAssembly As Assembly = Assembly.Load(referencedName.FullName)
             'Load its Custom attributes
-            Dim attributen() As Object = test.GetCustomAttributes(GetType(AttributeLoggerCategories), True)
+            Dim attributen() As Object = referencedAssembly.GetCustomAttributes(GetType(AttributeLoggerCategories), True)
             If Not attributen Is Nothing Then
                 'There are Logger Category return them and add them to the internal list
-                For Each attributecode As AttributeLoggerCategories In attributen
-                    ListCategories.Add(attributecode.Category)
+                For Each categoryAttribute As AttributeLoggerCategories In attributen
+                    ListCategories.Add(categoryAttribute.Category)
                 Next
             End If
         Next

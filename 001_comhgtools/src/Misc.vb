@@ -41,35 +41,35 @@ Public Class Misc
     ''' <returns>File encoding as System.Text.Encoding</returns>
     ''' <remarks></remarks>
     Public Shared Function getFileEncoding(ByVal strFilename As String) As System.Text.Encoding
-        Dim strEncoder As System.Text.Encoding = Nothing
-        Dim intPreamble(4) As Byte
+        Dim objEncoding As System.Text.Encoding = Nothing
+        Dim bytPreamble(4) As Byte
 
         Dim fs As New FileStream(strFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
         If fs.CanSeek Then
-            fs.Read(intPreamble, 0, 4)
-            If intPreamble(0) = &HEF And intPreamble(1) = &HBB And intPreamble(2) = &HBF Then
+            fs.Read(bytPreamble, 0, 4)
+            If bytPreamble(0) = &HEF And bytPreamble(1) = &HBB And bytPreamble(2) = &HBF Then
                 'UTF8
-                strEncoder = System.Text.Encoding.UTF8
-            ElseIf intPreamble(0) = &HFF And intPreamble(1) = &HFE And intPreamble(2) = &H0 And intPreamble(3) = &H0 Then
+                objEncoding = System.Text.Encoding.UTF8
+            ElseIf bytPreamble(0) = &HFF And bytPreamble(1) = &HFE And bytPreamble(2) = &H0 And bytPreamble(3) = &H0 Then
                 'UTF32
-                strEncoder = System.Text.Encoding.UTF32
-            ElseIf intPreamble(0) = &HFF And intPreamble(1) = &HFE Then
+                objEncoding = System.Text.Encoding.UTF32
+            ElseIf bytPreamble(0) = &HFF And bytPreamble(1) = &HFE Then
                 'Unicode
-                strEncoder = System.Text.Encoding.Unicode
-            ElseIf intPreamble(0) = &HFE And intPreamble(1) = &HFF Then
+                objEncoding = System.Text.Encoding.Unicode
+            ElseIf bytPreamble(0) = &HFE And bytPreamble(1) = &HFF Then
                 'Unicode big endian
-                strEncoder = System.Text.Encoding.BigEndianUnicode
-            ElseIf intPreamble(0) = &H0 And intPreamble(1) = &H0 And intPreamble(2) = &HFE And intPreamble(3) = &HFF Then
+                objEncoding = System.Text.Encoding.BigEndianUnicode
+            ElseIf bytPreamble(0) = &H0 And bytPreamble(1) = &H0 And bytPreamble(2) = &HFE And bytPreamble(3) = &HFF Then
                 'UTF32 big endian
-                strEncoder = New System.Text.UTF32Encoding(True, True)
+                objEncoding = New System.Text.UTF32Encoding(True, True)
             Else
                 'ANSI
-                strEncoder = System.Text.Encoding.Default
+                objEncoding = System.Text.Encoding.Default
             End If
         End If
         fs.Close()
 
-        Return strEncoder
+        Return objEncoding
 
     End Function
 
