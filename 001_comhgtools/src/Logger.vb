@@ -207,13 +207,10 @@ Imports System.Collections.Specialized
 
     ' --- Logfile öffnen ---
     Private Sub fileOpen()
-        Dim strAktFilename As String
         If strLogFile <> "" Then
-            strAktFilename = currentFilename()
-
             ' Append mode keeps existing content. FileShare.ReadWrite lets other processes
             ' open the file while a line is written.
-            output = New System.IO.StreamWriter(New System.IO.FileStream(strAktFilename, System.IO.FileMode.Append, System.IO.FileAccess.Write, System.IO.FileShare.ReadWrite), System.Text.Encoding.Default)
+            output = New System.IO.StreamWriter(New System.IO.FileStream(currentFilename(), System.IO.FileMode.Append, System.IO.FileAccess.Write, System.IO.FileShare.ReadWrite), System.Text.Encoding.Default)
             output.BaseStream.Seek(0, System.IO.SeekOrigin.End)
         End If
     End Sub

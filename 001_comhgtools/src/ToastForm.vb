@@ -26,8 +26,7 @@ Public Class ToastForm
         ' Das Fenster rechts unten positionieren, mit der Breite nach Show (Mono skaliert es beim ersten Show)
         Me.Top = _rect.Height
         Me.Show()
-        Dim _startX As Integer = (_rect.Width - Me.Width)
-        Me.Left = _startX
+        Me.Left = _rect.Width - Me.Width
 
         ' Das Fenster langsam sichtbar werden lassen
         For i As Integer = _rect.Height To (_rect.Height - Me.Height) Step -1
@@ -48,9 +47,8 @@ Public Class ToastForm
         Dim _rect As System.Drawing.Rectangle = System.Windows.Forms.Screen.GetWorkingArea(Me)
         ' Die Höhe bleibt für ein weiteres fadeIn, das bis zu ihr wächst
         Dim _height As Integer = Me.Height
-        Dim _startX As Integer = (_rect.Width - Me.Width)
         Me.Top = _rect.Height
-        Me.Left = _startX
+        Me.Left = _rect.Width - Me.Width
 
         For i As Integer = _rect.Height - Me.Height To _rect.Height
             Me.Top = i
