@@ -71,7 +71,7 @@ Public Class WinTail
             txtContent.Text = ""
             txtContent.Text = strContent
             Me.scrollToEnd()
-            Dim intTextLength As Integer = CInt(input.BaseStream.Position)
+            Dim pos2 As Integer = CInt(input.BaseStream.Position)
             watcher.Filter = strFilename
             watcher.Path = strPath
             watcher.EnableRaisingEvents = True
@@ -89,7 +89,7 @@ Public Class WinTail
             ToolBar1.Buttons(8).Enabled = True
             ToolBar1.Buttons(9).Enabled = True
             txtPositionVon.Text = pos1.ToString("###,##0")
-            txtPositionBis.Text = intTextLength.ToString("###,##0")
+            txtPositionBis.Text = pos2.ToString("###,##0")
 
             Call showStatus("Watching " & strPath & strFilename)
             updateTime()
@@ -131,8 +131,6 @@ Public Class WinTail
             ' An event with nothing new, for example a timestamp-only change, leaves the view as
             ' it is.
             If strContent <> "" Then
-                Dim intLastTextLength As Integer = txtContent.Text.Length
-                Dim intLenNewText As Integer = strContent.Length
                 Dim intNewPosition As Integer
                 strContent = txtContent.Text & strContent
                 ' Keep only the last intShow characters, e.g. 10000 shown plus 500 new keeps the
