@@ -230,7 +230,6 @@ Imports System.Collections.Specialized
         SyncLock Me
             fileOpen()
             Dim strCat As String
-            Dim arrStrCategory() As String
 
             ' The header is written once per instance, into whichever file is current at the
             ' first write. Files opened after a date change get no header.
