@@ -182,10 +182,10 @@ Imports System.Collections.Specialized
         bolFileNew = True
         eventlog = New EventLog("Application", ".", strApplication)
         ' Text für Level bereitstellen
-        strLevelText(0) = "Nothing    "
-        strLevelText(3) = "Information"
-        strLevelText(2) = "Warning    "
-        strLevelText(1) = "Error      "
+        strLevelText(lvlLoglevel.lvlNothing) = "Nothing    "
+        strLevelText(lvlLoglevel.lvlInformation) = "Information"
+        strLevelText(lvlLoglevel.lvlWarning) = "Warning    "
+        strLevelText(lvlLoglevel.lvlError) = "Error      "
     End Sub
 
     ' --- Alternative Constructor --- 

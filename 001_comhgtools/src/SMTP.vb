@@ -265,7 +265,7 @@ Public Class SMTP
         Dim b(256) As Byte
         Dim strResponse As String
 
-        intBytesReceived = soc.Receive(b, b.Length, 0)
+        intBytesReceived = soc.Receive(b, b.Length, SocketFlags.None)
         'returns the response message
         strResponse = ASCII.GetString(b, 0, intBytesReceived)
         If Not objLogger Is Nothing Then objLogger.log(strResponse, Logger.lvlLoglevel.lvlInformation)
@@ -278,7 +278,7 @@ Public Class SMTP
     Private Sub send(ByVal soc As Socket, ByVal strMessage As String)
         If Not objLogger Is Nothing Then objLogger.log(strMessage, Logger.lvlLoglevel.lvlInformation)
         Dim b() As Byte = ASCII.GetBytes(strMessage & vbCrLf)
-        soc.Send(b, b.Length, 0)
+        soc.Send(b, b.Length, SocketFlags.None)
     End Sub
 
 #End Region
